@@ -49,7 +49,7 @@ Public MustInherit Class S200Test
     End Function
 
     ''' <summary>Starts the program, selects a clock in the list and clicks a job's button.</summary>
-    Protected Shared Sub RunJob(ByVal ClockIndex As Integer, ByVal Job As Func(Of frmMain, Button), ByVal ParamArray Answers() As String)
+    Protected Shared Sub RunJob(ByVal ClockIndex As Integer, ByVal Job As Func(Of frmMain, Object), ByVal ParamArray Answers() As String)
         Run(Sub()
                 Dim F As frmMain = Start()
                 F.ComboBox1.SelectedIndex = ClockIndex

@@ -23,6 +23,11 @@ Partial Class frmMain
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
+        Me.FilesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NamesToUSBColourToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NamesToUSBBandWToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClockingsFromUSBToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClockingsFromCSVToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.HelpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ErrorSummaryToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ErrorDetailsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -39,12 +44,43 @@ Partial Class frmMain
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HelpToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FilesToolStripMenuItem, Me.HelpToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(584, 24)
         Me.MenuStrip1.TabIndex = 0
         Me.MenuStrip1.Text = "MenuStrip1"
+        '
+        'FilesToolStripMenuItem
+        '
+        Me.FilesToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NamesToUSBColourToolStripMenuItem, Me.NamesToUSBBandWToolStripMenuItem, Me.ClockingsFromUSBToolStripMenuItem, Me.ClockingsFromCSVToolStripMenuItem})
+        Me.FilesToolStripMenuItem.Name = "FilesToolStripMenuItem"
+        Me.FilesToolStripMenuItem.Size = New System.Drawing.Size(72, 20)
+        Me.FilesToolStripMenuItem.Text = "USB / CSV"
+        '
+        'NamesToUSBColourToolStripMenuItem
+        '
+        Me.NamesToUSBColourToolStripMenuItem.Name = "NamesToUSBColourToolStripMenuItem"
+        Me.NamesToUSBColourToolStripMenuItem.Size = New System.Drawing.Size(260, 22)
+        Me.NamesToUSBColourToolStripMenuItem.Text = "Send Names to USB (Colour Clocks)"
+        '
+        'NamesToUSBBandWToolStripMenuItem
+        '
+        Me.NamesToUSBBandWToolStripMenuItem.Name = "NamesToUSBBandWToolStripMenuItem"
+        Me.NamesToUSBBandWToolStripMenuItem.Size = New System.Drawing.Size(260, 22)
+        Me.NamesToUSBBandWToolStripMenuItem.Text = "Send Names to USB (B&&W Clocks)"
+        '
+        'ClockingsFromUSBToolStripMenuItem
+        '
+        Me.ClockingsFromUSBToolStripMenuItem.Name = "ClockingsFromUSBToolStripMenuItem"
+        Me.ClockingsFromUSBToolStripMenuItem.Size = New System.Drawing.Size(260, 22)
+        Me.ClockingsFromUSBToolStripMenuItem.Text = "Get Clockings from USB"
+        '
+        'ClockingsFromCSVToolStripMenuItem
+        '
+        Me.ClockingsFromCSVToolStripMenuItem.Name = "ClockingsFromCSVToolStripMenuItem"
+        Me.ClockingsFromCSVToolStripMenuItem.Size = New System.Drawing.Size(260, 22)
+        Me.ClockingsFromCSVToolStripMenuItem.Text = "Get Clockings from CSV"
         '
         'HelpToolStripMenuItem
         '
@@ -143,6 +179,11 @@ Partial Class frmMain
 
     End Sub
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FilesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NamesToUSBColourToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NamesToUSBBandWToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClockingsFromUSBToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClockingsFromCSVToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ErrorSummaryToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ErrorDetailsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

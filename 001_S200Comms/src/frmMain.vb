@@ -40,16 +40,21 @@ Public Class frmMain
         ClockErrorsFound = False
         NumberOfClocksBeingPolled = Last + 1
         For N As Integer = First To Last
-            I2 = N
-            FPonlyBL = FPOnly(I2)
-            ClearOnlyBL = ClearOnly(I2)
-            JobOnlyBL = JobOnly(I2)
+            SelectClock(N)
             ConnectClock(True)
             If bIsConnected Then
                 Job()
                 ConnectClock(False)
             End If
         Next
+    End Sub
+
+    ''' <summary>Makes clock N the one whose ClockID and options go with the clockings.</summary>
+    Private Sub SelectClock(ByVal N As Integer)
+        I2 = N
+        FPonlyBL = FPOnly(I2)
+        ClearOnlyBL = ClearOnly(I2)
+        JobOnlyBL = JobOnly(I2)
     End Sub
 
     Private Sub btnGetClockings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetClockings.Click
@@ -62,6 +67,36 @@ Public Class frmMain
         GetEmployeeData()
         ForEachClock(AddressOf SendNames)
     End Sub
+
+    Private Sub NamesToUSBColourToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NamesToUSBColourToolStripMenuItem.Click
+        ConnectDatabase()
+        GetEmployeeData()
+        SendNamesUSB()
+    End Sub
+
+    Private Sub NamesToUSBBandWToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NamesToUSBBandWToolStripMenuItem.Click
+        ConnectDatabase()
+        GetEmployeeData()
+        SendNamesUSBBandW()
+    End Sub
+
+    Private Sub ClockingsFromUSBToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClockingsFromUSBToolStripMenuItem.Click
+        If ClockFromFileSelected() Then GetDataFromUSB()
+    End Sub
+
+    Private Sub ClockingsFromCSVToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClockingsFromCSVToolStripMenuItem.Click
+        If ClockFromFileSelected() Then GetDataFromCSV()
+    End Sub
+
+    ''' <summary>The clockings of a file go with the clock selected in ComboBox1, not "All Clocks".</summary>
+    Private Function ClockFromFileSelected() As Boolean
+        If ComboBox1.SelectedIndex < 1 Then
+            MsgBox("Please select the clock that the file came from", MsgBoxStyle.Exclamation, AppName)
+            Return False
+        End If
+        SelectClock(ComboBox1.SelectedIndex - 1)
+        Return True
+    End Function
 
     Private Sub ErrorSummaryToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ErrorSummaryToolStripMenuItem.Click
         ShowLog("CommErrorMsg.txt")
