@@ -19,6 +19,7 @@ Public MustInherit Class S200Test
         IsTaaVer = False
         Combined = False
         FireCall = False
+        sTexttoSave = ""
     End Sub
 
     ''' <summary>Makes the database from the sample data, then runs the test's own SQL.</summary>

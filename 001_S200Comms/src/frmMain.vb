@@ -2,6 +2,7 @@
 ''' Main form. The jobs themselves are in modGeneral; each button or menu item starts one.
 ''' </summary>
 Public Class frmMain
+    Private FTPUser, FTPPassword As String
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AppName = "S200 Clock Communications"
@@ -19,7 +20,15 @@ Public Class frmMain
         Next
         ConnectDatabase()
         ' A failed connection has already closed the form.
-        If Not IsDisposed Then GetData()
+        If IsDisposed Then Exit Sub
+        ' The FTP copy of the clockings is set in s200.ini, beside the admin password.
+        SaveFTPFile = ReadIniValue(DBPath & "\s200.ini", "settings", "SaveFTPFile") = "1"
+        ServerFTPFolder = ReadIniValue(DBPath & "\s200.ini", "settings", "ServerFTPFolder")
+        FTPFileName = ReadIniValue(DBPath & "\s200.ini", "settings", "FTPFileName")
+        ClockOffset = Val(ReadIniValue(DBPath & "\s200.ini", "settings", "ClockOffset"))
+        FTPUser = ReadIniValue(DBPath & "\s200.ini", "settings", "FTPUser")
+        FTPPassword = ReadIniValue(DBPath & "\s200.ini", "settings", "FTPPassword")
+        GetData()
     End Sub
 
     ''' <summary>
@@ -59,6 +68,10 @@ Public Class frmMain
 
     Private Sub btnGetClockings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetClockings.Click
         ForEachClock(AddressOf GetDataClock)
+        ' SaveData writes no FTP file for FIRECALL.
+        If SaveFTPFile And Not FireCall AndAlso My.Computer.FileSystem.FileExists(ClockPath & "\ftp\" & FTPFileName) Then
+            UploadFile(ClockPath & "\ftp\" & FTPFileName, ServerFTPFolder.TrimEnd("/"c) & "/" & FTPFileName, FTPUser, FTPPassword)
+        End If
     End Sub
 
     Private Sub btnSendNames_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendNames.Click
