@@ -219,7 +219,7 @@ Public Class WifiTests
                 F.Show()
                 F.AboutToolStripMenuItem.PerformClick()
             End Sub)
-        Assert.Equal(New FrmWifi().AppName & vbNewLine & "Version: 1.0.0.0" & vbNewLine & "Copyright CYTEBEX Systems", Shown.Single())
+        Assert.Equal("WiFi / GPRS Clock Configuration Utility" & vbNewLine & "Version: 1.0.0.0" & vbNewLine & "Copyright CYTEBEX Systems", Shown.Single())
     End Sub
 
     <Fact>

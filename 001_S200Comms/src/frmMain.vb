@@ -22,12 +22,13 @@ Public Class frmMain
         ' A failed connection has already closed the form.
         If IsDisposed Then Exit Sub
         ' The FTP copy of the clockings is set in s200.ini, beside the admin password.
-        SaveFTPFile = ReadIniValue(DBPath & "\s200.ini", "settings", "SaveFTPFile") = "1"
-        ServerFTPFolder = ReadIniValue(DBPath & "\s200.ini", "settings", "ServerFTPFolder")
-        FTPFileName = ReadIniValue(DBPath & "\s200.ini", "settings", "FTPFileName")
-        ClockOffset = Val(ReadIniValue(DBPath & "\s200.ini", "settings", "ClockOffset"))
-        FTPUser = ReadIniValue(DBPath & "\s200.ini", "settings", "FTPUser")
-        FTPPassword = ReadIniValue(DBPath & "\s200.ini", "settings", "FTPPassword")
+        Dim Ini As String = DBPath & "\s200.ini"
+        SaveFTPFile = ReadIniValue(Ini, "settings", "SaveFTPFile") = "1"
+        ServerFTPFolder = ReadIniValue(Ini, "settings", "ServerFTPFolder")
+        FTPFileName = ReadIniValue(Ini, "settings", "FTPFileName")
+        ClockOffset = Val(ReadIniValue(Ini, "settings", "ClockOffset"))
+        FTPUser = ReadIniValue(Ini, "settings", "FTPUser")
+        FTPPassword = ReadIniValue(Ini, "settings", "FTPPassword")
         GetData()
     End Sub
 
