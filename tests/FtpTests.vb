@@ -19,7 +19,15 @@ Public Class FtpTests
             Directory.CreateDirectory(Path.Combine(Folder, "ftp"))
             Database()
             Clock(4370, "log: 1|1|0|2024-01-05 08:01:00|0", "log: 2|1|1|2024-01-05 17:30:00|123456")
-            Threading.Thread.Sleep(1000)
+            For Attempt As Integer = 1 To 100
+                Try
+                    Using Client As New Net.Sockets.TcpClient("127.0.0.1", Port)
+                    End Using
+                    Exit For
+                Catch ex As Net.Sockets.SocketException
+                    Threading.Thread.Sleep(100)
+                End Try
+            Next
             RunJob(1, Function(F) F.btnGetClockings)
         Finally
             FTPServer.Kill()

@@ -15,12 +15,10 @@ Public Class UsbTests
         Database("UPDATE Employees SET Status = 0 WHERE EmpID = 3;")
         Dim UserFile As String = Path.Combine(Folder, "user.dat")
         RunJob(0, Function(F) F.NamesToUSBColourToolStripMenuItem, UserFile)
-        Assert.Equal({
-            Chr(1) & Chr(0) & Chr(0) & "1234" & Zeros(4) & "John Smith".PadRight(24) & Chr(1) & Zeros(3) & Chr(1) & "0   " & Zeros(4) & "1" & Zeros(23),
-            Chr(2) & Chr(0) & Chr(0) & Zeros(8) & "Mary Jones".PadRight(24) & Chr(2) & Zeros(3) & Chr(1) & "0   " & Zeros(4) & "2" & Zeros(23),
-            Chr(3) & Chr(0) & Chr(14) & "4321" & Zeros(4) & "Admin".PadRight(24) & Chr(&HE8) & Chr(3) & Zeros(2) & Chr(1) & "0   " & Zeros(4) & "1000" & Zeros(20)},
-            {0, 72, 144}.Select(Function(I) Latin1.GetString(File.ReadAllBytes(UserFile), I, 72)))
-        Assert.Equal(216, File.ReadAllBytes(UserFile).Length)
+        Assert.Equal(Latin1.GetBytes(
+            Chr(1) & Chr(0) & Chr(0) & "1234" & Zeros(4) & "John Smith".PadRight(24) & Chr(1) & Zeros(3) & Chr(1) & "0   " & Zeros(4) & "1" & Zeros(23) &
+            Chr(2) & Chr(0) & Chr(0) & Zeros(8) & "Mary Jones".PadRight(24) & Chr(2) & Zeros(3) & Chr(1) & "0   " & Zeros(4) & "2" & Zeros(23) &
+            Chr(3) & Chr(0) & Chr(14) & "4321" & Zeros(4) & "Admin".PadRight(24) & Chr(&HE8) & Chr(3) & Zeros(2) & Chr(1) & "0   " & Zeros(4) & "1000" & Zeros(20)), File.ReadAllBytes(UserFile))
         Assert.Equal("Names sent to USB", Shown.Single())
     End Sub
 
@@ -30,11 +28,10 @@ Public Class UsbTests
         File.Delete(Path.Combine(Folder, "s200.ini"))
         Dim UserFile As String = Path.Combine(Folder, "user.dat")
         RunJob(0, Function(F) F.NamesToUSBBandWToolStripMenuItem, UserFile)
-        Assert.Equal(
+        Assert.Equal(Latin1.GetBytes(
             Chr(1) & Chr(0) & Chr(0) & "1234 " & "John Smi" & Chr(1) & Zeros(4) & Chr(1) & Zeros(2) & Chr(1) & Zeros(3) &
             Chr(2) & Chr(0) & Chr(0) & Space(5) & "Mary Jon" & Chr(2) & Zeros(4) & Chr(1) & Zeros(2) & Chr(2) & Zeros(3) &
-            Chr(3) & Chr(0) & Chr(14) & "1234 " & "Admin   " & Chr(&HE8) & Chr(3) & Zeros(3) & Chr(1) & Zeros(2) & Chr(&HE8) & Chr(3) & Zeros(2),
-            Latin1.GetString(File.ReadAllBytes(UserFile)))
+            Chr(3) & Chr(0) & Chr(14) & "1234 " & "Admin   " & Chr(&HE8) & Chr(3) & Zeros(3) & Chr(1) & Zeros(2) & Chr(&HE8) & Chr(3) & Zeros(2)), File.ReadAllBytes(UserFile))
     End Sub
 
     <Fact>
