@@ -50,6 +50,27 @@ Public Class S200Tests
     End Sub
 
     <Fact>
+    Public Sub SendsNamesWhenOneEmployeeIsActive()
+        Database("UPDATE Employees SET Status = 0 WHERE EmpID > 1;")
+        Clock(4371, "colour: yes")
+        RunJob(2, Function(F) F.btnSendNames)
+        Assert.Equal({"colour: yes", "user: 1|1|John Smith|1234|0|", "user: 1000|1000|Admin|4321|3|"}, File.ReadAllLines(ClockFile(4371)))
+        Assert.Empty(Shown)
+    End Sub
+
+    <Fact>
+    Public Sub EnablesTheClockAgainWhenAJobFails()
+        Database("UPDATE Employees SET Status = 0;")
+        Clock(4371, "colour: yes", "log: 3000000000|1|0|2024-01-08 07:59:00|0")
+        RunJob(2, Function(F) F.btnGetClockings)
+        Assert.Contains("Process:" & vbTab & "GetDataClock", Shown.Single())
+        RunJob(2, Function(F) F.btnSendNames)
+        Assert.Equal("Error getting Employee Numbers/Names", Shown(0))
+        Assert.Contains("Process:" & vbTab & "SendNames", Shown(1))
+        Assert.Equal({"colour: yes", "log: 3000000000|1|0|2024-01-08 07:59:00|0"}, File.ReadAllLines(ClockFile(4371)))
+    End Sub
+
+    <Fact>
     Public Sub ReportsAnUnreachableClock()
         Database()
         Dim Summary As String = "There were communication errors with the following clock(s):" & vbCrLf &
@@ -89,6 +110,19 @@ Public Class S200Tests
             " ERROR: Above clocking had invalid Job / Sale Code (12345)",
             " 00001007 FR 050124  0800  00002100  00000010 1",
             " ERROR: Above clocking had invalid Job / Sale Code (2100567)", ""}), Import())
+    End Sub
+
+    <Fact>
+    Public Sub WorksOutTheDayCodeInAMonthFirstCulture()
+        Database()
+        Clock(4370, "log: 5|1|1|2024-01-13 16:05:00|0", "log: 6|1|0|2024-01-05 08:00:00|0")
+        Run(Sub()
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+                Dim F As frmMain = Start()
+                F.ComboBox1.SelectedIndex = 1
+                F.btnGetClockings.PerformClick()
+            End Sub)
+        Assert.Contains(" 00000005 SA 130124  1605 O 1" & vbCrLf & " 00000006 FR 050124  0800 I 1" & vbCrLf, Import())
     End Sub
 
     <Fact>

@@ -28,8 +28,9 @@ Public Module Ui
                                 Next
                             End Sub)
         T.SetApartmentState(ApartmentState.STA)
+        T.IsBackground = True
         T.Start()
-        T.Join()
+        If Not T.Join(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("The steps did not end")
         If Failure IsNot Nothing Then Throw New Exception(Failure.ToString())
     End Sub
 

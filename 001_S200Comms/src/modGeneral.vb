@@ -392,6 +392,7 @@ ErrRtn:
         S200.EnableDevice(iMachineNumber, True)
         Exit Sub
 ErrRtn:
+        S200.EnableDevice(iMachineNumber, True)
         ErrReport("Module", "GetDataClock", Err.Description, Err.Number, vbInformation)
 
     End Sub
@@ -436,8 +437,7 @@ ErrRtn:
                 idSEnrollNumber = "0" + idSEnrollNumber
             Loop
         End If
-        ' The date is rebuilt as "day month year" text and read by Date.Parse with the current
-        ' culture settings.
+        ' The date is rebuilt as "day month year" text and read in that order, whatever the culture.
         idSWeekDay = DayID(idwDay.ToString & " " & idwMonth.ToString & " " & idwYear.ToString)
         If idwDay < 10 Then
             idSDay = "0" + idwDay.ToString
@@ -713,7 +713,7 @@ ErrRtn:
         With frmMain.PBar1
             .Visible = True
             .Minimum = 1
-            .Maximum = UserarLen
+            .Maximum = UserarLen + 1
             .Value = 1
             .Step = 1
         End With
@@ -796,6 +796,7 @@ ErrRtn:
         frmMain.PBar1.Visible = False
         Exit Sub
 ErrRtn:
+        S200.EnableDevice(iMachineNumber, True)
         ErrReport("Module", "SendNames", Err.Description, Err.Number, vbInformation)
 
     End Sub
@@ -852,7 +853,7 @@ ErrRtn:
 
                 End If
                 ' The password field is fixed at 8 characters, padded with null characters.
-                Do Until Len(Pwrd) = 8
+                Do Until Len(Pwrd) >= 8
                     Pwrd &= vbNullChar
                 Loop
                 TrimId = (I + 1).ToString
@@ -875,7 +876,7 @@ ErrRtn:
                 Pwrd = Trim(Pwrd)
             End If
 
-            Do Until Len(Pwrd) = 8
+            Do Until Len(Pwrd) >= 8
                 Pwrd &= vbNullChar
             Loop
             startIdx = 14
@@ -946,7 +947,7 @@ ErrRtn:
                     Pwrd = Employees(2, I).ToString
                     ' The password field is 5 characters, padded with spaces; a PIN of 0 becomes
                     ' five spaces.
-                    Do Until Len(Pwrd) = 5
+                    Do Until Len(Pwrd) >= 5
                         Pwrd &= " "
                     Loop
                 End If
@@ -969,7 +970,7 @@ ErrRtn:
                 Pwrd = "1234 "
             Else
                 Pwrd = Trim(Pwrd)
-                Do Until Len(Pwrd) = 5
+                Do Until Len(Pwrd) >= 5
                     Pwrd &= " "
                 Loop
             End If
@@ -1019,6 +1020,7 @@ ErrRtn:
             Dim FS As New System.IO.FileStream(frmMain.OpenFileDialog1.FileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Read)
             ArrAllData = System.IO.File.ReadAllBytes(frmMain.OpenFileDialog1.FileName)
             IdLen = Convert.ToInt32(FS.Length)
+            FS.Close()
             Dim startIdx As Integer = 0
             Dim iLen As Integer
             Dim K As Integer = 0
@@ -1050,7 +1052,6 @@ ErrRtn:
                     iLen = 0
                 End If
             Next
-            FS.Close()
             ' The records go only to the import file; no clock is cleared on this path.
             SaveData()
         End If
@@ -1154,6 +1155,7 @@ ErrRtn:
             _FileStream.Dispose()
 
         Catch ex As Exception
+            _FileStream.Close()
             ErrReport("Module", "UploadData", Err.Description, Err.Number, vbInformation, True)
         End Try
     End Sub
@@ -1162,7 +1164,7 @@ ErrRtn:
     ''' Returns the two-letter day code written in each import line.
     ''' </summary>
     Private Function DayID(ByVal DateString As String) As String
-        Select Case Date.Parse(DateString).DayOfWeek
+        Select Case Date.ParseExact(DateString, "d M yyyy", Globalization.CultureInfo.InvariantCulture).DayOfWeek
             Case DayOfWeek.Sunday
                 Return "SU"
             Case DayOfWeek.Monday

@@ -3,6 +3,7 @@
 ' variable (the current folder when it is not set). Nothing goes over the network. The file holds:
 '   name=value        a clock option (GetSysOption, SetSysOption)
 '   colour: yes|no    whether it is a colour (TFT) clock
+'   disabled          while EnableDevice has disabled the clock (it takes no clockings from staff)
 '   user: enrol number|card number|name|password|privilege|full name
 '   log: enrol number|verify mode|in/out mode|yyyy-MM-dd HH:mm:ss|work code
 Namespace zkemkeeper
@@ -44,7 +45,11 @@ Namespace zkemkeeper
         End Function
 
         Public Function EnableDevice(ByVal dwMachineNumber As Integer, ByVal bFlag As Boolean) As Boolean
-            Return Connected()
+            If Not Connected() Then Return False
+            Lines.Remove("disabled")
+            If Not bFlag Then Lines.Add("disabled")
+            File.WriteAllLines(ClockFile, Lines)
+            Return True
         End Function
 
         Public Function RefreshData(ByVal dwMachineNumber As Integer) As Boolean
