@@ -38,8 +38,11 @@ Public Class WifiTests
                 Assert.Equal("Connect", F.bt_Connect.Text)
                 F.tb_port.Text = " "
                 F.bt_Connect.PerformClick()
+                F.tb_port.Text = "4370a"
+                F.bt_Connect.PerformClick()
+                Assert.Equal(Cursors.Default, F.Cursor)
             End Sub)
-        Assert.Equal({"Unable to connect the device, ErrorCode=-1", "IP and Port cannot be null"}, Shown)
+        Assert.Equal({"Unable to connect the device, ErrorCode=-1", "IP and Port cannot be null", "Port must be a number"}, Shown)
     End Sub
 
     <Fact>

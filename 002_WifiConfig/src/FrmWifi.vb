@@ -47,7 +47,13 @@ Public Class FrmWifi
             Cursor = Cursors.Default
             Return
         End If
-        bIsConnected = axCZKEM1.Connect_Net(tb_IP.Text, Convert.ToInt32(tb_port.Text)) 'to connect the device , the detailed information of succeed or failure will be directly displayed in LCD of the device
+        Dim iPort As Integer
+        If Not Integer.TryParse(tb_port.Text, iPort) Then
+            Cursor = Cursors.Default
+            MessageBox.Show("Port must be a number", "Error")
+            Return
+        End If
+        bIsConnected = axCZKEM1.Connect_Net(tb_IP.Text, iPort) 'to connect the device , the detailed information of succeed or failure will be directly displayed in LCD of the device
         If bIsConnected = True Then
             bt_Connect.Text = "DisConnect"
             bt_Connect.Refresh()
@@ -377,11 +383,12 @@ Public Class FrmWifi
         OpenFileDialog1.Title = "Open WiFi configuration file"
         OpenFileDialog1.FileName = ""
 
+        Dim LoadFile As StreamReader = Nothing
         Try
             If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' Values are applied to the controls one by one. If a later line fails to convert,
                 ' the Catch reports it and the fields loaded before it keep their new values.
-                Dim LoadFile As StreamReader = My.Computer.FileSystem.OpenTextFileReader(OpenFileDialog1.FileName)
+                LoadFile = My.Computer.FileSystem.OpenTextFileReader(OpenFileDialog1.FileName)
                 Dim m_ReadLineFromFile As String
                 'ReadLine from file in the same order that you wrote to the file.
                 m_ReadLineFromFile = LoadFile.ReadLine
@@ -427,6 +434,7 @@ Public Class FrmWifi
                 LoadFile.Close()
             End If
         Catch ex As Exception
+            If LoadFile IsNot Nothing Then LoadFile.Close()
             MsgBox("The file could not be opened" & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, AppName)
         End Try
     End Sub
