@@ -40,10 +40,12 @@ Public Class UsbTests
         File.WriteAllText(Path.Combine(Folder, "s200.ini"), "[settings]" & vbCrLf & "admin=987654321" & vbCrLf)
         Dim UserFile As String = Path.Combine(Folder, "user.dat")
         RunJob(0, Function(F) F.NamesToUSBBandWToolStripMenuItem, UserFile)
-        Assert.Equal({"12345", "98765"}, {Latin1.GetString(File.ReadAllBytes(UserFile), 3, 5), Latin1.GetString(File.ReadAllBytes(UserFile), 31, 5)})
+        Dim Data As Byte() = File.ReadAllBytes(UserFile)
+        Assert.Equal({"12345", "98765"}, {Latin1.GetString(Data, 3, 5), Latin1.GetString(Data, 31, 5)})
         Dim ColourFile As String = Path.Combine(Folder, "colour.dat")
         RunJob(0, Function(F) F.NamesToUSBColourToolStripMenuItem, ColourFile)
-        Assert.Equal({"12345678", "98765432"}, {Latin1.GetString(File.ReadAllBytes(ColourFile), 3, 8), Latin1.GetString(File.ReadAllBytes(ColourFile), 75, 8)})
+        Data = File.ReadAllBytes(ColourFile)
+        Assert.Equal({"12345678", "98765432"}, {Latin1.GetString(Data, 3, 8), Latin1.GetString(Data, 75, 8)})
     End Sub
 
     <Fact>
