@@ -79,9 +79,8 @@ Module modGeneral
     Public Sub GetData()
         Dim CM As New OleDb.OleDbCommand
         Dim DR As OleDb.OleDbDataReader
-        Dim I, Q As Short
+        Dim Q As Short
         Dim SQLString As String
-        Dim TPDR As OleDb.OleDbDataReader
         ReDim IPAddList(0)
         ReDim Version(0)
         ReDim PortList(0)
@@ -92,7 +91,6 @@ Module modGeneral
         ReDim SaleCode(0)
         ReDim NonProd(0)
         ReDim ClockDesc(0)
-        I = 1
         Q = 0
         On Error GoTo ErrRtn
         SQLString = "SELECT JobSize, ClockPath, TPClocks FROM System"
@@ -101,7 +99,7 @@ Module modGeneral
         DR = CM.ExecuteReader
         If DR.HasRows Then
             DR.Read()
-            ClockPath = DR("ClockPath".ToString)
+            ClockPath = DR("ClockPath")
             JobSize = DR("JobSize")
             NumberTimeProClocks = DR("TPClocks")
         Else
@@ -113,7 +111,6 @@ Module modGeneral
         CM.Connection = CN
         CM.CommandType = System.Data.CommandType.Text
         DR = CM.ExecuteReader()
-        TPDR = DR
         'If combined, skip the TimePro clocks
         If (DR.HasRows And Combined) Then
             Do Until Q = NumberTimeProClocks
@@ -127,7 +124,7 @@ Module modGeneral
             While DR.Read()
                 ' Rows with an empty IP address are left out, so an array index is not a row
                 ' position; ClockID keeps the table ID.
-                If DR("IPAddress".ToString) <> "" Then
+                If DR("IPAddress") <> "" Then
                     'Get clock IP address
                     If IPAddList(0) = "" Then
                         IPAddList(0) = DR("IPAddress")
@@ -138,7 +135,7 @@ Module modGeneral
                         JobOnly(0) = DR("JobsOnly")
                         ClockID(0) = DR("ID")
                         ClockDesc(0) = DR("Description")
-                        ClockNum += CByte(1)
+                        ClockNum += 1
                     Else
                         ReDim Preserve IPAddList(UBound(IPAddList) + 1)
                         IPAddList(UBound(IPAddList)) = DR("IPAddress")
@@ -156,17 +153,16 @@ Module modGeneral
                         ClockID(UBound(ClockID)) = DR("ID")
                         ReDim Preserve ClockDesc(UBound(ClockDesc) + 1)
                         ClockDesc(UBound(ClockDesc)) = DR("Description")
-                        ClockNum += CByte(1)
+                        ClockNum += 1
                     End If
                 End If
             End While
         End If
-        TPDR.Close()
+        DR.Close()
         ' "All Clocks" takes combo index 0, so clock n appears at index n+1.
         frmMain.ComboBox1.Items.Add("All Clocks")
         frmMain.ComboBox1.Items.AddRange(ClockDesc)
         frmMain.ComboBox1.SelectedIndex = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\VB and VBA Program Settings\TimePro\setup", "Clocknumber", 0)
-        TPDR = Nothing
         SQLString = "SELECT SCNum FROM SaleCodes"
         CM.CommandText = SQLString
         CM.Connection = CN
@@ -243,7 +239,7 @@ ErrRtn:
                     Employees(0, I) = DR("EmpID")
                     Employees(1, I) = DR("Emp")
                     Employees(2, I) = DR("Pin")
-                    I += CShort(1)
+                    I += 1
                 End If
             End While
         Else
@@ -404,7 +400,6 @@ ErrRtn:
     ''' </summary>
     Private Sub ProcessData()
         Dim IsError As Boolean
-        Dim sAroundtext As String = ""
         iGLCount += 1
         IsError = False 'Reset error flag
         ' A work code of 0 means an attendance clocking and any other value a job clocking, unless
@@ -484,14 +479,11 @@ ErrRtn:
             ' only ClearOnlyBL marks the line. A marked line starts with ">" and is followed by an
             ' ERROR line.
             If JobOnlyBL Then
-                sAroundtext = sText
-                sText = ">" & sAroundtext & "ERROR above is an attendance clocking (Only Job Clockings accepted)" & vbCrLf
+                sText = ">" & sText & "ERROR above is an attendance clocking (Only Job Clockings accepted)" & vbCrLf
             ElseIf ClearOnlyBL Then
-                sAroundtext = sText
-                sText = ">" & sAroundtext & "ERROR Above clocking not processed (Clear Data Only)" & vbCrLf
+                sText = ">" & sText & "ERROR Above clocking not processed (Clear Data Only)" & vbCrLf
             ElseIf FPonlyBL = True And idwVerifyMode <> FPMode Then
-                sAroundtext = sText
-                sText = ">" & sAroundtext & "ERROR Above clocking not made by Finger Print" & vbCrLf
+                sText = ">" & sText & "ERROR Above clocking not made by Finger Print" & vbCrLf
             End If
             frmMain.TextBox1.Text += sText
             Exit Sub
@@ -566,7 +558,7 @@ ErrRtn:
                         idSWorkCode = Left(idwWorkCode.ToString, JobNumLen - 2)
                     End If
 
-                    If Val(CStr(idSWorkCode)) < 2051 Then
+                    If Val(idSWorkCode) < 2051 Then
                         'Less than 2051 must be non prod.
                         idSWorkCode = "2042"
 
@@ -596,8 +588,7 @@ ErrRtn:
                     sText += " ERROR: Above clocking had invalid Job / Sale Code (" & idwWorkCode.ToString & ")" & vbCrLf
                 End If
                 If ClearOnlyBL Then
-                    sAroundtext = sText
-                    sText = ">" & sAroundtext & "ERROR Above clocking not processed (Clear Data Only)" & vbCrLf
+                    sText = ">" & sText & "ERROR Above clocking not processed (Clear Data Only)" & vbCrLf
                 End If
             End If
             frmMain.TextBox1.Text += sText
@@ -856,7 +847,7 @@ ErrRtn:
                 Do Until Len(Pwrd) >= 8
                     Pwrd &= vbNullChar
                 Loop
-                TrimId = (I + 1).ToString
+                TrimId = I + 1
                 TPDat.SetSSRUserInfoToDat(sUserData, TrimId, startIdx, Pwrd, EN, EID, Privilege, cardnumber, EOT)
                 Array.Copy(sUserData, 0, ArrData, AllDataLen, 72)
                 sUserData = Nothing 'clear the variable
@@ -880,7 +871,7 @@ ErrRtn:
                 Pwrd &= vbNullChar
             Loop
             startIdx = 14
-            TrimId = (I + 1).ToString
+            TrimId = I + 1
             TPDat.SetSSRUserInfoToDat(sUserData, TrimId, startIdx, Pwrd, EN, EID, Privilege, cardnumber, EOT)
             Array.Copy(sUserData, 0, ArrData, AllDataLen, 72)
             sUserData = Nothing 'clear the variable
@@ -952,7 +943,7 @@ ErrRtn:
                     Loop
                 End If
 
-                TrimId = (I + 1).ToString
+                TrimId = I + 1
                 'Get string material
                 TPDat.SetUserInfoToDat(sUserData, TrimId, startIdx, Pwrd, EN, EID, Privilege, cardnumber, EOT)
                 'Copy string material to array of data
@@ -975,7 +966,7 @@ ErrRtn:
                 Loop
             End If
             startIdx = 14
-            TrimId = (I + 1).ToString
+            TrimId = I + 1
             'Get string material
             TPDat.SetUserInfoToDat(sUserData, TrimId, startIdx, Pwrd, EN, EID, Privilege, cardnumber, EOT)
             'Copy string material to array of data
@@ -1210,28 +1201,19 @@ ErrRtn:
     End Function
 
     Public Sub WriteIniValue(ByVal PathAndFileName As String, ByVal Section As String, ByVal ParamName As String, ByVal ParamVal As String)
-        Dim GP As String
-        Dim lPos As Integer
-        Dim FileName As String
-        GP = PathAndFileName
-        FileName = GP
-        lPos = WritePrivateProfileString(Section, ParamName, ParamVal, FileName)
+        WritePrivateProfileString(Section, ParamName, ParamVal, PathAndFileName)
     End Sub
 
     Public Function ReadIniValue(ByVal PathAndFileName As String, ByVal Section As String, ByVal ParamName As String) As String
         Dim RV As String
         Dim L As Long
-        Dim GP As String
         Dim Def As String
-        Dim FileName As String
         Def = ""
-        GP = PathAndFileName
-        FileName = GP
         ' GetPrivateProfileString fills at most 1024 characters, including the terminating null,
         ' and returns the count copied. Longer values are cut to 1023 characters, and a missing
         ' key returns the empty default.
         RV = Space(1024)
-        L = GetPrivateProfileString(Section, ParamName, Def, RV, Len(RV), FileName)
+        L = GetPrivateProfileString(Section, ParamName, Def, RV, Len(RV), PathAndFileName)
         ReadIniValue = Left(RV, CInt(L))
     End Function
 #End Region
