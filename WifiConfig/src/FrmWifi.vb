@@ -389,48 +389,29 @@ Public Class FrmWifi
                 ' Values are applied to the controls one by one. If a later line fails to convert,
                 ' the Catch reports it and the fields loaded before it keep their new values.
                 LoadFile = My.Computer.FileSystem.OpenTextFileReader(OpenFileDialog1.FileName)
-                Dim m_ReadLineFromFile As String
                 'ReadLine from file in the same order that you wrote to the file.
-                m_ReadLineFromFile = LoadFile.ReadLine
-                tb_IP.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                tb_port.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                tb_SSID.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                tb_wifipasswd.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
+                tb_IP.Text = LoadFile.ReadLine
+                tb_port.Text = LoadFile.ReadLine
+                tb_SSID.Text = LoadFile.ReadLine
+                tb_wifipasswd.Text = LoadFile.ReadLine
                 ' The line text is converted to a CheckState here. A non-numeric line throws and
                 ' the load stops in the Catch.
-                CB_DHCP.CheckState = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                tb_wifiip.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                tb_wifimask.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                tb_wifigateway.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                CheckBox1.CheckState = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                txt_APNname.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                txt_UserName.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                txt_AccessNum.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                txt_LinkPWD.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                txt_HTserver.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
+                CB_DHCP.CheckState = LoadFile.ReadLine
+                tb_wifiip.Text = LoadFile.ReadLine
+                tb_wifimask.Text = LoadFile.ReadLine
+                tb_wifigateway.Text = LoadFile.ReadLine
+                CheckBox1.CheckState = LoadFile.ReadLine
+                txt_APNname.Text = LoadFile.ReadLine
+                txt_UserName.Text = LoadFile.ReadLine
+                txt_AccessNum.Text = LoadFile.ReadLine
+                txt_LinkPWD.Text = LoadFile.ReadLine
+                txt_HTserver.Text = LoadFile.ReadLine
                 ' The line text is converted to an index. The value must fit the two items, 0 for
                 ' IP Mode and 1 for URL Mode.
-                WebSerURLModel_selete.SelectedIndex = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                txt_IPAddress.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                txt_URLAddress.Text = m_ReadLineFromFile
-                m_ReadLineFromFile = LoadFile.ReadLine
-                txt_Port.Text = m_ReadLineFromFile
+                WebSerURLModel_selete.SelectedIndex = LoadFile.ReadLine
+                txt_IPAddress.Text = LoadFile.ReadLine
+                txt_URLAddress.Text = LoadFile.ReadLine
+                txt_Port.Text = LoadFile.ReadLine
                 LoadFile.Close()
             End If
         Catch ex As Exception
