@@ -61,10 +61,10 @@ Public Class frmMain
 
     ''' <summary>Makes clock N the one whose ClockID and options go with the clockings.</summary>
     Private Sub SelectClock(ByVal N As Integer)
-        I2 = N
-        FPonlyBL = FPOnly(I2)
-        ClearOnlyBL = ClearOnly(I2)
-        JobOnlyBL = JobOnly(I2)
+        CurrentClock = N
+        FPonlyBL = FPOnly(CurrentClock)
+        ClearOnlyBL = ClearOnly(CurrentClock)
+        JobOnlyBL = JobOnly(CurrentClock)
     End Sub
 
     Private Sub btnGetClockings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetClockings.Click

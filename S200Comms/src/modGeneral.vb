@@ -12,7 +12,7 @@ Module modGeneral
     Private SaleCode() As Byte
     Private NonProd() As Short
     Private Employees(,) As Object
-    Public ClockNum, I2 As Byte
+    Public ClockNum, CurrentClock As Byte
     Private JobSize As Byte
     Private RecordCount As Integer
     Public bIsConnected As Object = False
@@ -261,8 +261,8 @@ ErrRtn:
 
     ''' <summary>
     ''' Connect=True starts a new clock. Its error count restarts at 1, and if the previous clock
-    ''' logged errors, ClocksWithErrors moves on so the next error gets a new column. I2 selects the
-    ''' clock in the parallel arrays filled by GetData.
+    ''' logged errors, ClocksWithErrors moves on so the next error gets a new column. CurrentClock
+    ''' selects the clock in the parallel arrays filled by GetData.
     ''' </summary>
     Public Sub ConnectClock(ByVal Connect As Boolean)
         Dim iErr As Integer
@@ -278,11 +278,11 @@ ErrRtn:
             bIsConnected = False
             ' The error summary is shown once, when the last polled clock disconnects, and only if
             ' an error was logged.
-            If (I2 + 1) = (NumberOfClocksBeingPolled) And ClockErrorList(0, 0) <> "" Then
+            If (CurrentClock + 1) = (NumberOfClocksBeingPolled) And ClockErrorList(0, 0) <> "" Then
                 MsgCommsErrors()
             End If
         Else
-            bIsConnected = S200.Connect_Net(IPAddList(I2), PortList(I2))
+            bIsConnected = S200.Connect_Net(IPAddList(CurrentClock), PortList(CurrentClock))
             If bIsConnected = True Then
                 iMachineNumber = 1 ' In fact, when you are using the tcp/ip communication, this parameter will be ignored, that is any integer will all right. Here we use 1.
                 S200.RegEvent(iMachineNumber, 65535) ' Here you can register the realtime events that you want to be triggered(the parameters 65535 means registering all)
@@ -297,14 +297,14 @@ ErrRtn:
                 S200.GetLastError(iErr)
                 If iErr = -7 Then
                     LogCommsErrors()
-                    CommErrReport("Module", "ConnectClock", ClockDesc(I2), iErr, vbInformation, True) 'operation failed
+                    CommErrReport("Module", "ConnectClock", ClockDesc(CurrentClock), iErr, vbInformation, True) 'operation failed
                 Else
                     LogCommsErrors()
-                    CommErrReport("Module", "ConnectClock", ClockDesc(I2), iErr, vbInformation, True)
+                    CommErrReport("Module", "ConnectClock", ClockDesc(CurrentClock), iErr, vbInformation, True)
                 End If
                 ' On a failed connection the same summary is shown if this was the last clock
                 ' counted in ClockNum.
-                If (I2 + 1) = ClockNum And ClockErrorList(0, 0) <> "" Then
+                If (CurrentClock + 1) = ClockNum And ClockErrorList(0, 0) <> "" Then
                     MsgCommsErrors()
                 End If
             End If
@@ -325,7 +325,7 @@ ErrRtn:
                 RecordCount = vnTotalLogCount
                 ' RecordCount is the count reported by the device and is checked against iGLCount
                 ' after the read.
-                frmMain.TextBox1.Text &= " Found " & RecordCount.ToString & " Clocking(s) for Clock " & (I2 + 1).ToString & vbCrLf
+                frmMain.TextBox1.Text &= " Found " & RecordCount.ToString & " Clocking(s) for Clock " & (CurrentClock + 1).ToString & vbCrLf
                 If S200.ReadGeneralLogData(iMachineNumber) Then
                     If Not IsColour Then
                         'Read all the attendance records from the clock
@@ -357,7 +357,7 @@ ErrRtn:
                     S200.GetLastError(iErr)
                     If iErr <> 0 Then
                         LogCommsErrors()
-                        CommErrReport("Module", "GetDataClock", ClockDesc(I2), iErr, vbInformation, True)
+                        CommErrReport("Module", "GetDataClock", ClockDesc(CurrentClock), iErr, vbInformation, True)
                     Else
                         MsgBox("No data from terminal returns!", vbExclamation, AppName)
                     End If
@@ -378,12 +378,12 @@ ErrRtn:
                     MsgBox("Not all records were downloaded, Please repeat operation", vbInformation, AppName)
                 End If
             Else
-                frmMain.TextBox1.Text &= " No Clocking Records for Clock " & (I2 + 1).ToString & vbCrLf
+                frmMain.TextBox1.Text &= " No Clocking Records for Clock " & (CurrentClock + 1).ToString & vbCrLf
             End If
         Else
             S200.GetLastError(iErr)
             LogCommsErrors()
-            CommErrReport("Module", "GetDataClock", ClockDesc(I2), iErr, vbInformation, True)
+            CommErrReport("Module", "GetDataClock", ClockDesc(CurrentClock), iErr, vbInformation, True)
         End If
         S200.EnableDevice(iMachineNumber, True)
         Exit Sub
@@ -469,7 +469,7 @@ ErrRtn:
             sText += idSWeekDay + " "
             sText += idSDay & idSMonth & idSYear & "  "
             sText += idsHour & idsMinute & " " & idSInOutMode
-            sText += " " + ClockID(I2).ToString
+            sText += " " + ClockID(CurrentClock).ToString
             If IsError Then
                 sText += " Employee number > 999" & vbCrLf
             Else
@@ -583,7 +583,7 @@ ErrRtn:
                     idSSaleCode = "  " + idSSaleCode
 
                 End If
-                sText += idSWorkCode & idSSaleCode & " " & ClockID(I2).ToString & vbCrLf
+                sText += idSWorkCode & idSSaleCode & " " & ClockID(CurrentClock).ToString & vbCrLf
                 If IsError Then
                     sText += " ERROR: Above clocking had invalid Job / Sale Code (" & idwWorkCode.ToString & ")" & vbCrLf
                 End If
@@ -621,7 +621,7 @@ ErrRtn:
         sFTPData &= idSInOutMode & ","
         sFTPData &= idsVerifyMode & "," & idSWorkCode & ","
         sFTPData &= Format(Now(), "dd/MM/yyyy HH:mm:ss") & ","
-        NewClockID = ClockID(I2) + ClockOffset
+        NewClockID = ClockID(CurrentClock) + ClockOffset
         sFTPData &= NewClockID.ToString & ","
         If sTexttoSave = "" Then
             sTexttoSave = sFTPData
@@ -677,7 +677,7 @@ ErrRtn:
         Else
             S200.GetLastError(iErr)
             LogCommsErrors()
-            CommErrReport("Module", "ClearData", ClockDesc(I2), iErr, vbInformation, True)
+            CommErrReport("Module", "ClearData", ClockDesc(CurrentClock), iErr, vbInformation, True)
             Exit Sub
         End If
 ErrRtn:
@@ -734,7 +734,7 @@ ErrRtn:
                 Else
                     S200.GetLastError(eCode)
                     LogCommsErrors()
-                    CommErrReport("Module", "SendNames", ClockDesc(I2), eCode, vbInformation, True)
+                    CommErrReport("Module", "SendNames", ClockDesc(CurrentClock), eCode, vbInformation, True)
                 End If
             Else
                 S200.SetStrCardNumber(EOT) 'Set the card number
@@ -744,7 +744,7 @@ ErrRtn:
                 Else
                     S200.GetLastError(eCode)
                     LogCommsErrors()
-                    CommErrReport("Module", "SendNames", ClockDesc(I2), eCode, vbInformation, True)
+                    CommErrReport("Module", "SendNames", ClockDesc(CurrentClock), eCode, vbInformation, True)
                 End If
             End If
             frmMain.PBar1.PerformStep()
@@ -769,7 +769,7 @@ ErrRtn:
             Else
                 S200.GetLastError(eCode)
                 LogCommsErrors()
-                CommErrReport("Module", "SendNames", ClockDesc(I2), eCode, vbInformation, True)
+                CommErrReport("Module", "SendNames", ClockDesc(CurrentClock), eCode, vbInformation, True)
             End If
         Else
             If S200.SSR_SetUserInfo(iMachineNumber, 1000, EN, Pwrd, 3, True) Then
@@ -778,7 +778,7 @@ ErrRtn:
             Else
                 S200.GetLastError(eCode)
                 LogCommsErrors()
-                CommErrReport("Module", "SendNames", ClockDesc(I2), eCode, vbInformation, True)
+                CommErrReport("Module", "SendNames", ClockDesc(CurrentClock), eCode, vbInformation, True)
             End If
         End If
         frmMain.PBar1.PerformStep()
@@ -1278,7 +1278,7 @@ ErrRtn:
         'Add a clock number to the number of clocks causing errors
         On Error GoTo ErrRtn
         If ClockErrorList(0, 0) = "" Then
-            ClockErrorList(0, 0) = ClockDesc(I2)
+            ClockErrorList(0, 0) = ClockDesc(CurrentClock)
             ClockErrorList(1, 0) = ClockNumberErrors
             ClockNumberErrors += 1
             ClockErrorsFound = True
@@ -1286,7 +1286,7 @@ ErrRtn:
             ' ReDim Preserve can only grow the last dimension, which is why each clock is a column
             ' here.
             ReDim Preserve ClockErrorList(1, ClocksWithErrors)
-            ClockErrorList(0, ClocksWithErrors) = ClockDesc(I2)
+            ClockErrorList(0, ClocksWithErrors) = ClockDesc(CurrentClock)
             ClockErrorList(1, ClocksWithErrors) = ClockNumberErrors
             ClockNumberErrors += 1
             ClockErrorsFound = True
