@@ -690,7 +690,7 @@ ErrRtn:
         Dim I As Short
         Dim EID As Integer
         Dim Privilege As Integer
-        Dim EN, EOT As String
+        Dim EN, EnrollNo As String
         Dim Pwrd As String = ""
         'Do Not Remove this line
         Privilege = 0
@@ -710,7 +710,7 @@ ErrRtn:
         End With
         For I = 0 To UserarLen
             'Get the ID to store with Name
-            EOT = Employees(0, I).ToString
+            EnrollNo = Employees(0, I).ToString
             EID = Employees(0, I)
             EN = Employees(1, I).ToString
             ' A PIN of 0 is sent as no password.
@@ -723,12 +723,12 @@ ErrRtn:
             EN = StrConv(EN, VbStrConv.ProperCase)
             'For ID numbers up to 9999
             If IsColour = False Then
-                S200.SetStrCardNumber(EOT) 'Set the card number
-                If S200.SetUserInfo(iMachineNumber, EOT, EN, Pwrd, Privilege, True) Then
+                S200.SetStrCardNumber(EnrollNo) 'Set the card number
+                If S200.SetUserInfo(iMachineNumber, EnrollNo, EN, Pwrd, Privilege, True) Then
                     'This writes only valid length names to clock(10 chars or less, 1-4 numbers)
-                    frmMain.TextBox1.Text += "Sent " & EOT & vbTab & EN & "   to the clock" & vbCrLf
+                    frmMain.TextBox1.Text += "Sent " & EnrollNo & vbTab & EN & "   to the clock" & vbCrLf
                     If S200.SetUserExtName(iMachineNumber, EID, EN) Then
-                        frmMain.TextBox1.Text += "Sent " & EOT & vbTab & EN & "  Full name to the clock" & vbCrLf
+                        frmMain.TextBox1.Text += "Sent " & EnrollNo & vbTab & EN & "  Full name to the clock" & vbCrLf
                     End If
 
                 Else
@@ -737,10 +737,10 @@ ErrRtn:
                     CommErrReport("Module", "SendNames", ClockDesc(CurrentClock), eCode, vbInformation, True)
                 End If
             Else
-                S200.SetStrCardNumber(EOT) 'Set the card number
+                S200.SetStrCardNumber(EnrollNo) 'Set the card number
                 If S200.SSR_SetUserInfo(iMachineNumber, EID.ToString, EN, Pwrd, Privilege, True) Then
                     'This writes only valid length names to clock(24 chars or less, 1-10 numbers)
-                    frmMain.TextBox1.Text += "Sent " & EOT & vbTab & EN & "   to the clock" & vbCrLf
+                    frmMain.TextBox1.Text += "Sent " & EnrollNo & vbTab & EN & "   to the clock" & vbCrLf
                 Else
                     S200.GetLastError(eCode)
                     LogCommsErrors()
@@ -800,17 +800,17 @@ ErrRtn:
         Dim EN As String
         Dim EID As Integer
         Dim AllDataLen As Integer
-        Dim Privilege As Integer
-        Dim EOT, Pwrd As String
-        Dim cardnumber As String
+        Dim Group As Integer
+        Dim EnrollNo, Pwrd As String
+        Dim TimeZones As String
         Pwrd = ""
         'Do Not Remove this line
         Dim TPDat As New Structs.UDisk
-        Dim TrimId As Integer
-        Dim startIdx As Integer
-        startIdx = 0
-        Privilege = 1
-        cardnumber = "0   "
+        Dim RecordNumber As Integer
+        Dim Privilege As Integer
+        Privilege = 0
+        Group = 1
+        TimeZones = "0   "
         ReDim sUserData(71)
         AllDataLen = 0
         UserarLen = CInt((Employees.Length / 3) - 1)
@@ -825,7 +825,7 @@ ErrRtn:
             For I = 0 To UserarLen
 
                 'Remove any previous proper case and convert to proper case
-                EOT = Employees(0, I).ToString
+                EnrollNo = Employees(0, I).ToString
                 EN = Employees(1, I).ToString
                 EN = StrConv(EN, VbStrConv.ProperCase)
                 ' The name field is fixed at 24 characters, cut or padded with spaces.
@@ -847,15 +847,15 @@ ErrRtn:
                 Do Until Len(Pwrd) >= 8
                     Pwrd &= vbNullChar
                 Loop
-                TrimId = I + 1
-                TPDat.SetSSRUserInfoToDat(sUserData, TrimId, startIdx, Pwrd, EN, EID, Privilege, cardnumber, EOT)
+                RecordNumber = I + 1
+                TPDat.SetSSRUserInfoToDat(sUserData, RecordNumber, Privilege, Pwrd, EN, EID, Group, TimeZones, EnrollNo)
                 Array.Copy(sUserData, 0, ArrData, AllDataLen, 72)
                 sUserData = Nothing 'clear the variable
                 AllDataLen += 72
 
             Next
             'Add admin user
-            EOT = "1000"
+            EnrollNo = "1000"
             EN = "Admin                   "
             EID = 1000
             Pwrd = ""
@@ -870,9 +870,9 @@ ErrRtn:
             Do Until Len(Pwrd) >= 8
                 Pwrd &= vbNullChar
             Loop
-            startIdx = 14
-            TrimId = I + 1
-            TPDat.SetSSRUserInfoToDat(sUserData, TrimId, startIdx, Pwrd, EN, EID, Privilege, cardnumber, EOT)
+            Privilege = 14
+            RecordNumber = I + 1
+            TPDat.SetSSRUserInfoToDat(sUserData, RecordNumber, Privilege, Pwrd, EN, EID, Group, TimeZones, EnrollNo)
             Array.Copy(sUserData, 0, ArrData, AllDataLen, 72)
             sUserData = Nothing 'clear the variable
             System.IO.File.WriteAllBytes(frmMain.SaveFileDialog1.FileName, ArrData)
@@ -893,18 +893,18 @@ ErrRtn:
         Dim EN As String
         Dim EID As Integer
         Dim AllDataLen As Integer
-        Dim Privilege As Integer
-        Dim EOT As Integer
+        Dim Group As Integer
+        Dim EnrollNo As Integer
         Dim Pwrd As String
-        Dim cardnumber As Integer
+        Dim TimeZones As Integer
         Pwrd = ""
         'Do Not Remove this line
         Dim TPDat As New Structs.UDisk
-        Dim TrimId As Integer
-        Dim startIdx As Integer
-        startIdx = 0
-        Privilege = 1
-        cardnumber = 0
+        Dim RecordNumber As Integer
+        Dim Privilege As Integer
+        Privilege = 0
+        Group = 1
+        TimeZones = 0
         sUserData = Nothing
         AllDataLen = 0
         UserarLen = CInt((Employees.Length / 3) - 1)
@@ -918,7 +918,7 @@ ErrRtn:
         If frmMain.SaveFileDialog1.ShowDialog() = DialogResult.OK Then
 
             For I = 0 To UserarLen
-                EOT = Employees(0, I)
+                EnrollNo = Employees(0, I)
 
                 'Remove any previous proper case and convert to proper case
                 EN = Employees(1, I).ToString
@@ -943,16 +943,16 @@ ErrRtn:
                     Loop
                 End If
 
-                TrimId = I + 1
+                RecordNumber = I + 1
                 'Get string material
-                TPDat.SetUserInfoToDat(sUserData, TrimId, startIdx, Pwrd, EN, EID, Privilege, cardnumber, EOT)
+                TPDat.SetUserInfoToDat(sUserData, RecordNumber, Privilege, Pwrd, EN, EID, Group, TimeZones, EnrollNo)
                 'Copy string material to array of data
                 Array.Copy(sUserData, 0, ArrData, AllDataLen, 28)
                 sUserData = Nothing
                 AllDataLen += 28
             Next
             'Add TimePro Id of 1000 for Admin
-            EOT = 1000
+            EnrollNo = 1000
             EN = "Admin   "
             EID = 1000
             Pwrd = ""
@@ -965,10 +965,10 @@ ErrRtn:
                     Pwrd &= " "
                 Loop
             End If
-            startIdx = 14
-            TrimId = I + 1
+            Privilege = 14
+            RecordNumber = I + 1
             'Get string material
-            TPDat.SetUserInfoToDat(sUserData, TrimId, startIdx, Pwrd, EN, EID, Privilege, cardnumber, EOT)
+            TPDat.SetUserInfoToDat(sUserData, RecordNumber, Privilege, Pwrd, EN, EID, Group, TimeZones, EnrollNo)
             'Copy string material to array of data
             Array.Copy(sUserData, 0, ArrData, AllDataLen, 28)
             sUserData = Nothing
