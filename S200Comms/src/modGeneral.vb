@@ -318,7 +318,6 @@ ErrRtn:
         Dim iErr, vnTotalLogCount As Integer
         On Error GoTo ErrRtn
         iGLCount = 0
-        ' The device stays disabled while the log is read and is enabled again at the end.
         S200.EnableDevice(iMachineNumber, False)
         If S200.GetDeviceStatus(iMachineNumber, 6, vnTotalLogCount) = True Then
             If vnTotalLogCount > 0 Then
